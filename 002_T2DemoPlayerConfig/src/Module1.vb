@@ -3,7 +3,7 @@ Imports System.IO
 Module Module1
 
     <STAThread()> _
-    Sub Main(ByVal args() As String)
+    Function Main(ByVal args() As String) As Integer
         Dim exitCode As Integer
         Try
             Dim sw As StreamWriter
@@ -31,7 +31,7 @@ Module Module1
             Console.ReadLine()
             exitCode = 1
         End Try
-
-    End Sub
+        Return exitCode
+    End Function
 
 End Module
