@@ -1,7 +1,5 @@
 Public Class ConfigTests
 
-    Private ReadOnly ConfigExe As String = Built("002_T2DemoPlayerConfig/src", "T2DemoPlayerConfig.exe")
-
     <Fact>
     Public Sub WritesConfigForFolderSplitAtItsSpace()
         Dim folder = TempFolder() & "R&D/"
