@@ -21,6 +21,8 @@ Public Class PlayerTests
         Dim output = Mono(game & "T2DemoPlayer.exe", "", game & "base\recordings\mine.rec").Output
         Assert.Contains("-playdemo mine.rec" & vbLf & "recorded here", output)
         Assert.Single(Directory.GetFiles(game & "base/recordings"))
+        File.WriteAllText(game & "base/recordings/my demo.rec", "spaced name")
+        Assert.Contains("-playdemo my demo.rec" & vbLf & "spaced name", Mono(game & "T2DemoPlayer.exe", "", game & "base\recordings\my demo.rec").Output)
     End Sub
 
     <Fact>

@@ -71,7 +71,7 @@ Module Module1
                     ' in place, and the game gets only the part after that folder, e.g.
                     ' "C:\T2\GameData\base\recordings\a.rec" becomes "a.rec".
                     strDemoArgument = strDemoArgument.Remove(0, strDemoDir.Length)
-                    ProcessStarterStuff.Arguments = " -nologin -playdemo " & strDemoArgument
+                    ProcessStarterStuff.Arguments = " -nologin -playdemo """ & strDemoArgument & """"
                     p = System.Diagnostics.Process.Start(ProcessStarterStuff)
                     Return
                 End If
