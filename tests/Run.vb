@@ -3,7 +3,7 @@ Public Module Run
 
     Private ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "../../../.."))
 
-    Public ReadOnly ConfigExe As String = Built("002_T2DemoPlayerConfig/src", "T2DemoPlayerConfig.exe")
+    Public ReadOnly ConfigExe As String = Built("T2DemoPlayerConfig/src", "T2DemoPlayerConfig.exe")
 
     Public Function Built(project As String, name As String) As String
         Return Path.Combine(Root, project, "bin/Debug/net48", name)
@@ -38,7 +38,7 @@ Public Module Run
         For Each name In exeNames
             File.Copy(Built("stubs/Tribes2", "Tribes2.exe"), folder & name)
         Next
-        File.Copy(Built("001_T2DemoPlayer/src", "T2DemoPlayer.exe"), folder & "T2DemoPlayer.exe")
+        File.Copy(Built("T2DemoPlayer/src", "T2DemoPlayer.exe"), folder & "T2DemoPlayer.exe")
         Mono(ConfigExe, "", folder)
         Return folder
     End Function
