@@ -6,7 +6,6 @@ Module Module1
 
     Sub Main(ByVal strArgs() As String)
         Dim appReader As New AppSettingsReader
-        Dim p As System.Diagnostics.Process
         Dim strDemoName As String = CType(appReader.GetValue("T2TempDemoName", GetType(String)), String)
         Dim strGameDir As String = CType(appReader.GetValue("T2GameDataDirectory", GetType(String)), String)
         Dim strDemoDir As String
@@ -57,7 +56,7 @@ Module Module1
 
             Try
                 ProcessStarterStuff.Arguments = " -nologin -playdemo random"
-                p = System.Diagnostics.Process.Start(ProcessStarterStuff)
+                Process.Start(ProcessStarterStuff)
             Catch exc As Exception
                 Console.WriteLine("There was an error:" & exc.ToString)
                 Console.WriteLine("Press any key to exit")
@@ -72,7 +71,7 @@ Module Module1
                     ' "C:\T2\GameData\base\recordings\a.rec" becomes "a.rec".
                     strDemoArgument = strDemoArgument.Remove(0, strDemoDir.Length)
                     ProcessStarterStuff.Arguments = " -nologin -playdemo """ & strDemoArgument & """"
-                    p = System.Diagnostics.Process.Start(ProcessStarterStuff)
+                    Process.Start(ProcessStarterStuff)
                     Return
                 End If
                 If Not Directory.Exists(strDemoDir) Then Directory.CreateDirectory(strDemoDir)
@@ -80,7 +79,7 @@ Module Module1
                 ' the folder never holds more than one temporary copy.
                 File.Copy(strDemoArgument, strDemoDir & strDemoName, True)
                 ProcessStarterStuff.Arguments = " -nologin -playdemo " & strDemoName
-                p = System.Diagnostics.Process.Start(ProcessStarterStuff)
+                Process.Start(ProcessStarterStuff)
             Catch exc As Exception
                 Console.WriteLine("There was an error:" & exc.ToString)
                 Console.WriteLine("Press any key to exit")
