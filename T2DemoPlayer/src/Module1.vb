@@ -25,7 +25,7 @@ Module Module1
         End If
 
         strDemoDir = strGameDir & CType(appReader.GetValue("T2DemoDirectory", GetType(String)), String)
-        ' Needed so the file name appends cleanly and the prefix length above matches.
+        ' Needed so the file name appends cleanly and the prefix length below matches.
         If Not strDemoDir.EndsWith("\") Then
             strDemoDir += "\"
         End If
